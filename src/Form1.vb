@@ -437,7 +437,6 @@ LoopX:
         'フォントコレクションにフォントを追加する
         pfc.AddFontFile(Application.StartupPath & "\Parts\fGraph.ttf")
         Dim fnt_A As New Font(pfc.Families(0), 13) 'pfc.Families(0)から選びFontの大きさを13として設定する
-        pfc.Dispose()
         Dim fnt_B As New Font("MS Gothic", 9)
         Dim v1 As Integer = 6 'x軸の正の数の数値を右にずらす幅、y軸の負の数の数値を下にずらす幅
         Dim v2 As Integer = 6 'x軸の数値を下にずらす幅
@@ -495,6 +494,7 @@ LoopX:
         g.DrawString("y", fnt_A, Brushes.Black, ScaleWidth * 10 - 15, -5)
         '座標原点を描画する
         g.DrawString("O", fnt_A, Brushes.Black, ScaleWidth * 9.5 - 5, ScaleWidth * 10 - 1)
+        pfc.Dispose()
 
         picPlane.Image = Canvas
         'Graphicsオブジェクトを廃棄する

@@ -1,0 +1,4 @@
+'操作説明書を表示するダイアログ
+Public Class Browser
+
+End Class
