@@ -255,7 +255,7 @@ RemoveX:
         ' For example, "y=1/2x+3" becomes ",,1/2,,3" and then splits into "1/2" and "3".
         Dim ST As String() = ColumnX.Split(",")
         '係数の桁数を制限する
-        TmpRegex = New Regex("^\d$|^\d\.\d$|^d\d$|^\d/\d$|^\d/\d\d$|^\d\d/\d$|^\d\d/\d\d$")
+        TmpRegex = New Regex("^\d$|^\d\.\d$|^\d\d$|^\d/\d$|^\d/\d\d$|^\d\d/\d$|^\d\d/\d\d$")
         For Each S As String In ST
             If S.Contains(".") And S.Contains("/") Then
                 '分数に小数が含まれる入力を制限する
@@ -503,6 +503,10 @@ LoopX:
     End Sub
     Private Sub againAToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles againAToolStripMenuItem.Click
         Call SetForm()
+    End Sub
+
+    Private Sub closeCToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles closeCToolStripMenuItem.Click
+        Me.Close()
     End Sub
 
     '関数表示部分にグラフの線の色見本を描く

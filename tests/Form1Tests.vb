@@ -120,6 +120,16 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub CloseEndsTheFormAndKeepsItsPlace()
+        Dim f = Shown()
+        f.Location = New Point(123, 45)
+        f.closeCToolStripMenuItem.PerformClick()
+        Assert.True(f.IsDisposed)
+        Assert.Equal(123, Global.fGraph.My.MySettings.Default.Left)
+        Assert.Equal(45, Global.fGraph.My.MySettings.Default.Top)
+    End Sub
+
+    <Fact>
     Public Sub ManualOpensInTheBrowserDialog()
         Using f = Shown()
             Assert.IsType(Of Browser)(DialogOf(AddressOf f.操作説明MToolStripMenuItem.PerformClick))
@@ -132,6 +142,28 @@ Public Class Form1Tests
         Using f = Shown()
             Dim about = DialogOf(AddressOf f.バージョン情報hToolStripMenuItem.PerformClick)
             Assert.Contains(GetType(Form1).Assembly.GetName().Version.ToString(), DirectCast(about, AboutBox1).LabelVersion.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InputIsRefusedOutOfRangeOrWithDecimalFractions()
+        Using f = Shown()
+            Assert.Null(Draw(f, "y=12x"))
+            Assert.Equal(1, Member(f, "CntGraph"))
+            For Each refused In {"y=123x", "y=1.5/2x"}
+                Assert.NotNull(Draw(f, refused))
+                Assert.Equal(1, Member(f, "CntGraph"))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AtMostTenGraphs()
+        Using f = Shown()
+            For i = 1 To 11
+                Draw(f, "y=" & i)
+            Next
+            Assert.Equal(10, Member(f, "CntGraph"))
         End Using
     End Sub
 
