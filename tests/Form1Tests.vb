@@ -37,7 +37,7 @@ Public Class Form1Tests
         Return seen
     End Function
 
-    ' Types the formula and presses 描画; returns the warning that it showed, if any.
+    ' Puts the formula in 関数式 and presses 描画; returns the warning that it showed, if any.
     Private Shared Function Draw(f As Form1, formula As String) As Form
         f.txtFunc.Text = formula
         Return DialogOf(AddressOf f.btnStart.PerformClick)
@@ -209,8 +209,9 @@ Public Class Form1Tests
             Assert.Equal("－"c, Press("-"c).KeyChar)
             Assert.True(Press("a"c).Handled)
             Assert.True(Press(ChrW(13)).Handled)
-            Assert.False(Press("2"c).Handled)
-            Assert.Equal("2"c, Press("2"c).KeyChar)
+            Dim digit = Press("2"c)
+            Assert.False(digit.Handled)
+            Assert.Equal("2"c, digit.KeyChar)
             Assert.True(Press("^"c).Handled)
             Assert.Equal("²"c, Press("2"c).KeyChar)
             Press("^"c)
