@@ -119,7 +119,7 @@ Public Class Form1
             'マイナスを認識するための全角文字を半角に置き換える
             Fm = Fm.Replace("－", "-")
             'y=+として式を入力された場合の対策部分
-            If Fm.Substring(2, 1) = "+" Then
+            If Fm.Length > 2 AndAlso Fm.Substring(2, 1) = "+" Then
                 Fm = "y=" & Fm.Substring(3)
             End If
             'グラフに使用する関数式の入力を制限する
@@ -231,7 +231,7 @@ LoopX:
         StartX = ColumnX.IndexOf("x", StartX)
         ' Where x follows a non-digit, a 1 is added before it, so "y=-x+2" becomes "y=-1x+2" and
         ' every x term yields a coefficient below.
-        If Regex.IsMatch(ColumnX.Substring(StartX - 1, 1), "[^0-9]") Then
+        If StartX = 0 OrElse Regex.IsMatch(ColumnX.Substring(StartX - 1, 1), "[^0-9]") Then
             ColumnX = ColumnX.Substring(0, StartX) & "1" & ColumnX.Substring(StartX)
             StartX = StartX + 2
         Else
@@ -562,8 +562,8 @@ LoopX:
         '分数の係数を[]で囲む
         For Each S As String In ST
             If S.Contains("/") Then
-                ' Replace changes every occurrence of the same text.
-                Fm = Fm.Replace(S, "[" & S & "]")
+                ' Only a whole fraction not yet bracketed, so "1/2" in "11/2" or "[1/2]" stays.
+                Fm = Regex.Replace(Fm, "(?<![\d/\[])" & S & "(?![\d/])", "[" & S & "]")
             End If
         Next
         Return Fm
@@ -695,6 +695,8 @@ EndDlisplayLoop: '表示用の3行（分子・中央・分母）
         picFunctionText.Image = CanvasF
 
         G.Dispose()
+        Fnt.Dispose()
+        pfc.Dispose()
 
     End Sub
 

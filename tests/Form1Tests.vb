@@ -91,9 +91,11 @@ Public Class Form1Tests
             Assert.Null(Draw(f, ""))
             Assert.True(Blank(Canvas(f)))
             Assert.Same(f.txtFunc, f.ActiveControl)
-            Assert.NotNull(Draw(f, "y=x+x²"))
-            Assert.True(Blank(Canvas(f)))
-            Assert.Equal("", f.txtFunc.Text)
+            For Each refused In {"y=x+x²", "5", "x"}
+                Assert.NotNull(Draw(f, refused))
+                Assert.True(Blank(Canvas(f)))
+                Assert.Equal("", f.txtFunc.Text)
+            Next
         End Using
     End Sub
 
@@ -195,6 +197,8 @@ Public Class Form1Tests
             Assert.Equal("y=-[6/x]", Member(f, "Arrange", "y=-6/x"))
             Assert.Equal("y=-[1/2]x+3", Member(f, "Arrange", "y=-1/2x+3"))
             Assert.Equal("y=2x+1", Member(f, "Arrange", "y=2x+1"))
+            Assert.Equal("y=[1/2]x+[1/2]", Member(f, "Arrange", "y=1/2x+1/2"))
+            Assert.Equal("y=[11/2]x+[1/2]", Member(f, "Arrange", "y=11/2x+1/2"))
         End Using
     End Sub
 
