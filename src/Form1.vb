@@ -148,17 +148,17 @@ Public Class Form1
                 'グラフの表示をスムーズにする
                 Graph.SmoothingMode = SmoothingMode.AntiAlias
                 'グラフを生成する
-                Dim i, j, k As Decimal
+                Dim StepX, FirstX, LastX As Decimal
                 Dim xDecimal As String
                 Dim yDecimal As String
                 ' Decimal steps keep x exact (-9.9, -9.8, ...), so the text put into the formula
                 ' carries no binary rounding tails.
-                i = 0.1
-                j = xMin
-                k = xMax
+                StepX = 0.1
+                FirstX = xMin
+                LastX = xMax
                 xDecimal = ""
 NextLine:
-                For x = j To k Step i
+                For x = FirstX To LastX Step StepX
                     Dim xTargetX1 As Decimal
                     Dim xTargetY1 As Decimal
                     Dim xTargetX2 As Decimal
@@ -184,7 +184,7 @@ NextLine:
                     xTargetX1 = OrgX + (CDec(xDecimal) * ScaleWidth)
                     xTargetY1 = OrgY - (CDec(yDecimal) * ScaleWidth)
                     ' Each step draws the segment from x to x+0.1.
-                    xDecimal = CStr(x + i)
+                    xDecimal = CStr(x + StepX)
                     If xDecimal.StartsWith("-") Then
                         Display_x_Result = Fm.Replace("x", "(" & xDecimal & ")")
                     Else
@@ -206,7 +206,7 @@ NextLine:
                     Try
                         xTargetY2 = OrgY - (CDec(yDecimal) * ScaleWidth)
                     Catch ex As InvalidCastException
-                        j = CDec(xDecimal) + i
+                        FirstX = CDec(xDecimal) + StepX
                         GoTo NextLine
                     End Try
 
@@ -574,7 +574,7 @@ LoopX:
         '[]の中の分子と分母の桁をそろえる
         Dim i As Integer = 0
 DisplayLoop:
-        If Fm.IndexOf("[", i) = -1 Then GoTo EndDlisplayLoop
+        If Fm.IndexOf("[", i) = -1 Then GoTo EndDisplayLoop
         i = Fm.IndexOf("[", i)
         Dim R1 As Integer = Fm.IndexOf("]", i + 1)
         Dim S1 As String = Fm.Substring(i + 1, R1 - i - 1)
@@ -601,28 +601,28 @@ DisplayLoop:
         i += 1
         GoTo DisplayLoop
 
-EndDlisplayLoop: '表示用の3行（分子・中央・分母）
+EndDisplayLoop: '表示用の3行（分子・中央・分母）
 
 
         Dim St(2) As String
 
 
-        Dim X As Boolean = False
-        Dim Y As Boolean = False
+        Dim InNumerator As Boolean = False
+        Dim InDenominator As Boolean = False
 
         i = -1
         For Each T As String In Fm
             i += 1
             '分子・分母・それ以外の切り替え
             If T = "[" Then
-                X = True
-                Y = False
+                InNumerator = True
+                InDenominator = False
             ElseIf T = "/" Then
-                X = False
-                Y = True
+                InNumerator = False
+                InDenominator = True
             ElseIf T = "]" Then
-                X = False
-                Y = False
+                InNumerator = False
+                InDenominator = False
             End If
 
             If T = "[" Then
@@ -644,16 +644,16 @@ EndDlisplayLoop: '表示用の3行（分子・中央・分母）
                 End Select
             End If
 
-            If X And Y = False Then
+            If InNumerator And InDenominator = False Then
                 If T <> "[" Then St(0) &= T ' 分子区分
             End If
 
-            If Y And X = False Then
+            If InDenominator And InNumerator = False Then
                 If T <> "/" Then St(2) &= T ' 分母区分
             End If
             ' Characters outside a fraction go on the middle row, with a full-pitch blank above
             ' and below so the three rows stay aligned.
-            If X = False And Y = False Then
+            If InNumerator = False And InDenominator = False Then
                 If T <> "]" Then
                     St(0) &= "#" ' 分子区分
                     St(1) &= T ' 中央
@@ -753,9 +753,9 @@ EndDlisplayLoop: '表示用の3行（分子・中央・分母）
     End Sub
 
     Private Sub バージョン情報hToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles バージョン情報hToolStripMenuItem.Click
-        Dim Aifo = AboutBox1
-        Aifo.ShowDialog(Me)
-        Aifo.Dispose()
+        Dim ab = AboutBox1
+        ab.ShowDialog(Me)
+        ab.Dispose()
     End Sub
 
     '終了時のフォームの位置を保存する処理
