@@ -99,7 +99,7 @@ Public Class Form1
         ' One pixel smaller than picPlane, giving 400x400 for the plotted lines.
         CanvasGraph = New Bitmap(picPlane.Width - 1, picPlane.Height - 1)
         picFunctionText.Image = Nothing
-        CanvasF = New Bitmap(170, picPlane.Height)
+        CanvasF = New Bitmap(picFunctionText.Width, picPlane.Height)
         'フォームサイズを変更
         ClientSize = New Size(picPlane.Location.X + picPlane.Width + Plus,
                               picPlane.Location.Y + picPlane.Height + Plus)
@@ -148,17 +148,15 @@ Public Class Form1
                 'グラフの表示をスムーズにする
                 Graph.SmoothingMode = SmoothingMode.AntiAlias
                 'グラフを生成する
-                Dim StepX, FirstX, LastX As Decimal
+                Dim StepX, FirstX As Decimal
                 Dim xDecimal As String
                 Dim yDecimal As String
                 ' Decimal steps keep x exact (-9.9, -9.8, ...), so the text put into the formula
                 ' carries no binary rounding tails.
                 StepX = 0.1
                 FirstX = xMin
-                LastX = xMax
-                xDecimal = ""
 NextLine:
-                For x = FirstX To LastX Step StepX
+                For x = FirstX To xMax Step StepX
                     Dim xTargetX1 As Decimal
                     Dim xTargetY1 As Decimal
                     Dim xTargetX2 As Decimal
@@ -315,7 +313,7 @@ Exit_InputControl:
 
     '計算できる形に式を整える
     '掛け算の*を補う
-    Private Function Restore(Fm As String)
+    Private Function Restore(Fm As String) As String
         '計算しやすい形に調整する
         Fm = Replace(Fm, "x²", "xx")
         Fm = Replace(Fm, "x³", "xxx")
@@ -383,8 +381,7 @@ LoopX:
                 Try
                     Ans = CStr(CDec(FVal) / CDec(SVal))
                 Catch ex As DivideByZeroException
-                    NFm = ""
-                    Return NFm
+                    Return ""
                 End Try
             End If
             If Ans.StartsWith("-") = False Then
@@ -489,11 +486,11 @@ LoopX:
 
 
         'x軸のアルファベット表記を描画する
-        g.DrawString("x", fnt_A, Brushes.Black, ScaleWidth * 20 - 15, ScaleWidth * 10)
+        g.DrawString("x", fnt_A, Brushes.Black, ScaleWidth * 20 - 15, OrgY)
         'y軸のアルファベット表記を描画する
-        g.DrawString("y", fnt_A, Brushes.Black, ScaleWidth * 10 - 15, -5)
+        g.DrawString("y", fnt_A, Brushes.Black, OrgX - 15, -5)
         '座標原点を描画する
-        g.DrawString("O", fnt_A, Brushes.Black, ScaleWidth * 9.5 - 5, ScaleWidth * 10 - 1)
+        g.DrawString("O", fnt_A, Brushes.Black, ScaleWidth * 9.5 - 5, OrgY - 1)
         pfc.Dispose()
 
         picPlane.Image = Canvas
@@ -535,7 +532,6 @@ LoopX:
             '"y=a/x"の場合は"a/x"の部分を[]で囲む
             Dim RestReg As New Regex("[-+=y]")
             Dim RstString As String = RestReg.Replace(Fm, "")
-            Fm = GMBak
             Fm = Fm.Replace(RstString, "[" & RstString & "]")
             Return Fm
         End If
